@@ -376,10 +376,10 @@ Public NotInheritable Class Options
             Dim webService As New WebService(archiveSetting)
 
             Select Case Await webService.TestConnection(Me.txtAccountID.Text, Me.txtUsername.Text, Me.txtPassword.Text)
-                Case WebService.ConnectionType.Failed
+                Case WebService.ConnectionType.None
                     MessageBox.Show(Me, My.Resources.LoginFailed, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-                ' Every result other than Failed is reported as a successful test.
+                ' Every result other than None is reported as a successful test.
                 Case Else
                     MessageBox.Show(Me, My.Resources.TestSuccessful, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
 

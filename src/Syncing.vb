@@ -91,7 +91,7 @@ Public Class Syncing
                         Dim WebService = New WebService(ArchiveSetting)
                         ' No usable connection is treated as a login failure, so it goes through
                         ' the same backoff as other errors.
-                        If WebService.UsingConnectionType = ConnectionType.None Then
+                        If WebService.UsingConnectionType = WebService.ConnectionType.None Then
                             Throw New ApplicationException(My.Resources.LoginFailed)
                         End If
                         Dim Data = Await WebService.GetArchiveFileAsync(ArchiveSetting.AccountID, ArchiveSetting.Username, ArchiveSetting.Password, ArchiveSetting.LastID)

@@ -35,4 +35,10 @@ Namespace ObveRix.Utilities
 
 	End Class
 
+	Friend Enum ApplicationUpgradeBoxResult
+		Download
+		Remind
+		DoNotAskAgain
+	End Enum
+
 End Namespace
