@@ -121,12 +121,12 @@ Public Class WebService
         ElseIf UsingConnectionType = ConnectionType.SOAP Then
             Dim ws As New digiCentralArchiveSync.digiCentral.WebSite.Service
             ConnectToServer(ws)
-            Dim bytesPassword() As Byte = Cryptography.Encrypt(System.Text.Encoding.Unicode.GetBytes(password), "<passphrase>", "<salt>", "<init-vector>", 256)
+            Dim bytesPassword() As Byte = Cryptography.Encrypt(System.Text.Encoding.Unicode.GetBytes(password), Cryptography.passPhrase, Cryptography.saltValue, Cryptography.initVector, Cryptography.keySize)
             Dim data() As Byte = ws.GetArchiveFile(accountId, username, Convert.ToBase64String(bytesPassword), lastId)
             If data Is Nothing Then
                 Return Nothing
             Else
-                Return Cryptography.Decrypt(data, "<passphrase>", "<salt>", "<init-vector>", 256)
+                Return Cryptography.Decrypt(data, Cryptography.passPhrase, Cryptography.saltValue, Cryptography.initVector, Cryptography.keySize)
             End If
 
         Else
@@ -159,7 +159,7 @@ Public Class WebService
         ElseIf UsingConnectionType = ConnectionType.SOAP Then
             Dim ws As New digiCentralArchiveSync.digiCentral.WebSite.Service
             ConnectToServer(ws)
-            Dim bytesPassword() As Byte = Cryptography.Encrypt(System.Text.Encoding.Unicode.GetBytes(password), "<passphrase>", "<salt>", "<init-vector>", 256)
+            Dim bytesPassword() As Byte = Cryptography.Encrypt(System.Text.Encoding.Unicode.GetBytes(password), Cryptography.passPhrase, Cryptography.saltValue, Cryptography.initVector, Cryptography.keySize)
             Return ws.GetArchiveFileInfo(accountId, username, Convert.ToBase64String(bytesPassword), lastId)
         End If
         Return Nothing
@@ -191,7 +191,7 @@ Public Class WebService
         ElseIf UsingConnectionType = ConnectionType.SOAP Then
             Dim ws As New digiCentralArchiveSync.digiCentral.WebSite.Service
             ConnectToServer(ws)
-            Dim bytesPassword() As Byte = Cryptography.Encrypt(System.Text.Encoding.Unicode.GetBytes(password), "<passphrase>", "<salt>", "<init-vector>", 256)
+            Dim bytesPassword() As Byte = Cryptography.Encrypt(System.Text.Encoding.Unicode.GetBytes(password), Cryptography.passPhrase, Cryptography.saltValue, Cryptography.initVector, Cryptography.keySize)
             Return ws.GetArchiveMaxID(accountId, username, Convert.ToBase64String(bytesPassword))
         End If
         Return 0
@@ -206,7 +206,7 @@ Public Class WebService
         ElseIf responseGetToken.StatusCode = System.Net.HttpStatusCode.NotFound Then
             Dim ws As New digiCentralArchiveSync.digiCentral.WebSite.Service
             ConnectToServer(ws)
-            Dim bytesPassword() As Byte = Cryptography.Encrypt(System.Text.Encoding.Unicode.GetBytes(password), "<passphrase>", "<salt>", "<init-vector>", 256)
+            Dim bytesPassword() As Byte = Cryptography.Encrypt(System.Text.Encoding.Unicode.GetBytes(password), Cryptography.passPhrase, Cryptography.saltValue, Cryptography.initVector, Cryptography.keySize)
             Return IIf(ws.TestConnection(accountId, username, Convert.ToBase64String(bytesPassword)), ConnectionType.SOAP, ConnectionType.None)
 
         Else

@@ -12,6 +12,72 @@ Imports System.Xml.Serialization
 
 Namespace digiCentral.WebSite
     
+    '''<summary>
+    '''SOAP client for the archive web service (Data/Service.asmx). The caller sets Url, Timeout and
+    '''Proxy before each call.
+    '''</summary>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.4084.0"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     System.Web.Services.WebServiceBindingAttribute(Name:="ServiceSoap", [Namespace]:="digiCentral.Website")>  _
+    Public Class Service
+        Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
+        
+        '''<remarks/>
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
+        '''<remarks/>
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("digiCentral.Website/GetArchiveFile", RequestNamespace:="digiCentral.Website", ResponseNamespace:="digiCentral.Website", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function GetArchiveFile(ByVal accountID As String, ByVal username As String, ByVal password As String, ByVal lastID As Integer) As <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")> Byte()
+            Dim results() As Object = Me.Invoke("GetArchiveFile", New Object() {accountID, username, password, lastID})
+            Return CType(results(0),Byte())
+        End Function
+        
+        '''<remarks/>
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("digiCentral.Website/GetArchiveFileInfo", RequestNamespace:="digiCentral.Website", ResponseNamespace:="digiCentral.Website", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function GetArchiveFileInfo(ByVal accountID As String, ByVal username As String, ByVal password As String, ByVal lastID As Integer) As FileInfo
+            Dim results() As Object = Me.Invoke("GetArchiveFileInfo", New Object() {accountID, username, password, lastID})
+            Return CType(results(0),FileInfo)
+        End Function
+        
+        '''<remarks/>
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("digiCentral.Website/GetArchiveMaxID", RequestNamespace:="digiCentral.Website", ResponseNamespace:="digiCentral.Website", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function GetArchiveMaxID(ByVal accountID As String, ByVal username As String, ByVal password As String) As Integer
+            Dim results() As Object = Me.Invoke("GetArchiveMaxID", New Object() {accountID, username, password})
+            Return CType(results(0),Integer)
+        End Function
+        
+        '''<remarks/>
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("digiCentral.Website/TestConnection", RequestNamespace:="digiCentral.Website", ResponseNamespace:="digiCentral.Website", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function TestConnection(ByVal accountID As String, ByVal username As String, ByVal password As String) As Boolean
+            Dim results() As Object = Me.Invoke("TestConnection", New Object() {accountID, username, password})
+            Return CType(results(0),Boolean)
+        End Function
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0"),  _
+     System.SerializableAttribute(),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="digiCentral.Website")>  _
+    Public Class FileInfo
+        
+        Private locationNameField As String
+        
+        '''<remarks/>
+        Public Property LocationName() As String
+            Get
+                Return Me.locationNameField
+            End Get
+            Set
+                Me.locationNameField = value
+            End Set
+        End Property
+    End Class
+    
     '''<remarks/>
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.4084.0"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
