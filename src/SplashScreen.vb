@@ -36,10 +36,9 @@ Public Class SplashScreen
 
         Icon = My.Resources.App
 
-        Using standardFont As Font = CType(ApplicationTitle.Font.Clone(), Font)
-            FontHelper.UseStandardFont(Controls)
-            ApplicationTitle.Font = standardFont
-        End Using
+        Dim standardFont As Font = CType(ApplicationTitle.Font.Clone(), Font)
+        FontHelper.UseStandardFont(Controls)
+        ApplicationTitle.Font = standardFont
 
         SysTrayIcon.Icon = My.Resources.Retrieve
         SysTrayIcon.Text = My.Application.Info.Title
@@ -211,7 +210,7 @@ EndOfUpgradeCheck:
 #Region "Tooltip menu item"
 
     Private Sub ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles _
-        OptionsToolStripMenuItem.Click, AboutToolStripMenuItem.Click, ErrorToolStripMenuItem.Click, CheckNowToolStripMenuItem.Click, ExitToolStripMenuItem.Click
+        OptionsToolStripMenuItem.Click, UpgradesToolStripMenuItem.Click, AboutToolStripMenuItem.Click, ErrorToolStripMenuItem.Click, CheckNowToolStripMenuItem.Click, ExitToolStripMenuItem.Click
         Select Case True
             Case sender Is OptionsToolStripMenuItem
                 SyncingController.StopMonitor()
