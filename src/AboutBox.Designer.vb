@@ -1,0 +1,85 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class AboutBox
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.LabelProductName = New System.Windows.Forms.Label()
+        Me.LabelVersion = New System.Windows.Forms.Label()
+        Me.LabelCopyright = New System.Windows.Forms.Label()
+        Me.OKButton = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'LabelProductName
+        '
+        Me.LabelProductName.AutoSize = True
+        Me.LabelProductName.Location = New System.Drawing.Point(12, 12)
+        Me.LabelProductName.Name = "LabelProductName"
+        Me.LabelProductName.TabIndex = 0
+        '
+        'LabelVersion
+        '
+        Me.LabelVersion.AutoSize = True
+        Me.LabelVersion.Location = New System.Drawing.Point(12, 36)
+        Me.LabelVersion.Name = "LabelVersion"
+        Me.LabelVersion.TabIndex = 1
+        '
+        'LabelCopyright
+        '
+        Me.LabelCopyright.AutoSize = True
+        Me.LabelCopyright.Location = New System.Drawing.Point(12, 60)
+        Me.LabelCopyright.Name = "LabelCopyright"
+        Me.LabelCopyright.TabIndex = 2
+        '
+        'OKButton
+        '
+        Me.OKButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.OKButton.Location = New System.Drawing.Point(217, 92)
+        Me.OKButton.Name = "OKButton"
+        Me.OKButton.Size = New System.Drawing.Size(75, 23)
+        Me.OKButton.TabIndex = 3
+        Me.OKButton.Text = "OK"
+        '
+        'AboutBox
+        '
+        Me.AcceptButton = Me.OKButton
+        Me.CancelButton = Me.OKButton
+        Me.ClientSize = New System.Drawing.Size(304, 127)
+        Me.Controls.Add(Me.LabelProductName)
+        Me.Controls.Add(Me.LabelVersion)
+        Me.Controls.Add(Me.LabelCopyright)
+        Me.Controls.Add(Me.OKButton)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "AboutBox"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents LabelProductName As System.Windows.Forms.Label
+    Friend WithEvents LabelVersion As System.Windows.Forms.Label
+    Friend WithEvents LabelCopyright As System.Windows.Forms.Label
+    Friend WithEvents OKButton As System.Windows.Forms.Button
+
+End Class
