@@ -73,7 +73,19 @@ Public Class Syncing
         NextAttempt = Date.MinValue
     End Sub
 
-    Private Async Sub SyncBackgroundReader_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles SyncBackgroundWorker.DoWork
+    ''' <summary>
+    ''' Waits for a web call without blocking this thread's messages: the popup lives on the worker
+    ''' thread, and its fade timer sets properties here with a blocking Invoke.
+    ''' </summary>
+    Private Shared Function WaitPumping(Of T)(task As Task(Of T)) As T
+        Do Until task.IsCompleted
+            Application.DoEvents()
+            Threading.Thread.Sleep(1)
+        Loop
+        Return task.GetAwaiter().GetResult()
+    End Function
+
+    Private Sub SyncBackgroundReader_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles SyncBackgroundWorker.DoWork
         ' The worker thread does not take the UI culture, so it is set here for resource strings
         ' to use the configured language.
         Threading.Thread.CurrentThread.CurrentUICulture = My.Settings.Language
@@ -88,13 +100,13 @@ Public Class Syncing
                         ' Clearing the error on every attempt lets the tray icon return to normal
                         ' once a retry starts.
                         ErrorMessage = Nothing
-                        Dim WebService = New WebService(ArchiveSetting)
+                        Dim WebService = WaitPumping(Task.Run(Function() New WebService(ArchiveSetting)))
                         ' No usable connection is treated as a login failure, so it goes through
                         ' the same backoff as other errors.
                         If WebService.UsingConnectionType = WebService.ConnectionType.None Then
                             Throw New ApplicationException(My.Resources.LoginFailed)
                         End If
-                        Dim Data = Await WebService.GetArchiveFileAsync(ArchiveSetting.AccountID, ArchiveSetting.Username, ArchiveSetting.Password, ArchiveSetting.LastID)
+                        Dim Data = WaitPumping(Task.Run(Function() WebService.GetArchiveFileAsync(ArchiveSetting.AccountID, ArchiveSetting.Username, ArchiveSetting.Password, ArchiveSetting.LastID)))
                         If Data IsNot Nothing Then
                             ' Payload layout: bytes 0–3 are the archive ID, 4–7 the time, and the
                             ' rest is the file. For example, 108 bytes leave 100 bytes of content.
@@ -116,7 +128,7 @@ Public Class Syncing
                             End Select
                             Dim ArchiveFolder As String = ArchiveSetting.ArchiveFolder
                             If ArchiveSetting.UseLocationInPath Then
-                                Dim Info As digiCentral.WebSite.FileInfo = Await WebService.GetArchiveFileInfo(ArchiveSetting.AccountID, ArchiveSetting.Username, ArchiveSetting.Password, ArchiveID)
+                                Dim Info As digiCentral.WebSite.FileInfo = WaitPumping(Task.Run(Function() WebService.GetArchiveFileInfo(ArchiveSetting.AccountID, ArchiveSetting.Username, ArchiveSetting.Password, ArchiveID)))
                                 If Not String.IsNullOrEmpty(Info.LocationName) Then
                                     Dim LocationName As String = ObveRix.Utilities.PathHelper.RemoveInvalidFileNameChars(Info.LocationName, "_"c)
                                     ' A location name made only of spaces and dots would not give
