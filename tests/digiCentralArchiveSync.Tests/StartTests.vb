@@ -1,0 +1,53 @@
+Imports digiCentralArchiveSync
+
+''' <summary>Job 1 (start) and job 11 (exit), through the program's own Sub Main.</summary>
+<TestFixture>
+Public Class StartTests
+
+    Private Shared Sub RunProgram()
+        digiCentralArchiveSync.My.MyApplication.Main(New String() {})
+    End Sub
+
+    <Test>
+    Public Sub FirstRunAsksForTheFirstAccountAndCancelEndsTheProgram()
+        ResetSettings()
+        Dim optionsSeen As Options = Nothing
+        Dim splashVisible As Boolean
+        Answer(Function() OpenForm(Of Options)(), Sub(f)
+                                                       optionsSeen = DirectCast(f, Options)
+                                                       splashVisible = OpenForm(Of SplashScreen)() IsNot Nothing
+                                                       optionsSeen.butCancel.PerformClick()
+                                                   End Sub)
+        RunProgram()
+
+        Assert.That(optionsSeen, [Is].Not.Null, "the first-account Options dialog")
+        Assert.That(Options.ArchiveSetting.AccountID, [Is].Empty)
+        Assert.That(digiCentralArchiveSync.My.MyApplicationSettings.IsDefaults, [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub WithASavedAccountTheMonitorRunsAndExitStopsIt()
+        Dim folder = NewFolder()
+        Dim server = StartServer(folder)
+        Try
+            SaveAccounts(NewAccount(server, NewFolder()), NewAccount(server, NewFolder()))
+            Dim workersAtStart As List(Of Syncing) = Nothing
+            Dim splash As SplashScreen = Nothing
+            Dim upgradeTimer = Function(f As Form) DirectCast(GetPrivate(f, "timerSoftwareUpgrade"), Windows.Forms.Timer)
+            Answer(Function() Application.OpenForms.OfType(Of SplashScreen)().FirstOrDefault(Function(f) Not f.Visible AndAlso upgradeTimer(f).Enabled),
+                   Sub(f)
+                       workersAtStart = Syncings()
+                       splash = DirectCast(f, SplashScreen)
+                       splash.ExitToolStripMenuItem.PerformClick()
+                   End Sub)
+            RunProgram()
+
+            Assert.That(workersAtStart, [Has].Count.EqualTo(2), "one worker for each saved account")
+            Assert.That(splash.SysTrayIcon.Visible, [Is].False)
+            Assert.That(workersAtStart.Select(Function(s) DirectCast(GetPrivate(s, "SyncBackgroundWorker"), ComponentModel.BackgroundWorker).IsBusy), [Has].All.False)
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
+End Class
