@@ -39,8 +39,8 @@ Public Class StubServer
         If listener IsNot Nothing Then Throw New InvalidOperationException("The server is already running.")
         EnsureCertificate(HttpsPort)
         Dim l As New HttpListener()
-        l.Prefixes.Add($"https://*:{HttpsPort}/")
-        l.Prefixes.Add($"http://*:{HttpPort}/")
+        l.Prefixes.Add($"https://localhost:{HttpsPort}/")
+        l.Prefixes.Add($"http://localhost:{HttpPort}/")
         Try
             l.Start()
         Catch
@@ -320,7 +320,7 @@ Public Class StubServer
 
     ' ---- The https certificate ----
 
-    ''' <summary>Mono's HttpListener reads the certificate of https://*:PORT/ from PORT.cer and
+    ''' <summary>Mono's HttpListener reads the certificate of https://localhost:PORT/ from PORT.cer and
     ''' PORT.pvk in ~/.config/.mono/httplistener. One self-signed CN=localhost certificate is made
     ''' (and trusted for this user's Mono clients) the first time, and copied for each port.</summary>
     Private Shared Sub EnsureCertificate(port As Integer)

@@ -23,48 +23,63 @@ Public Class SyncingTests
     End Sub
 
     ''' <summary>Saves the account and starts the monitor, as the splash does.</summary>
-    Private Function StartSyncing(account As ArchiveSetting) As Syncing
-        SaveAccounts(account)
+    Private Function StartSyncing(ParamArray accounts As ArchiveSetting()) As Syncing
+        SaveAccounts(accounts)
         SyncingController.StartMonitor(trayIcon)
-        Return Syncings().Single()
+        Return Syncings().First()
     End Function
 
-    Private Shared Function SavedLastID() As Integer
-        Return DirectCast(AppSettings.Load().ArchiveSettings(0), ArchiveSetting).LastID
+    ''' <summary>The popups on screen; the workers open and close theirs meanwhile.</summary>
+    Private Shared Function VisiblePopups() As List(Of PopupNotifier)
+        Try
+            Return Application.OpenForms.OfType(Of PopupNotifier)().Where(Function(p) p.Visible).ToList()
+        Catch ex As InvalidOperationException
+            Return New List(Of PopupNotifier)
+        End Try
+    End Function
+
+    Private Shared Function SavedLastID(Optional index As Integer = 0) As Integer
+        Return DirectCast(AppSettings.Load().ArchiveSettings(index), ArchiveSetting).LastID
     End Function
 
     <Test>
-    Public Sub EveryFileIsFetchedOverRestNamedByItsConventionWithAPopup()
+    Public Sub EveryFileIsFetchedOverRestNamedByEachAccountsConventionWithStackedPopups()
         WriteFile(serverFolder, "a.ddd", Card(1, "DRV0000000001000"))
         WriteFile(serverFolder, "b.ddd", Card(2, "WSC0000000002000"))
         WriteFile(serverFolder, "c.ddd", VehicleUnit("WDB9634031L123456"))
         server = StartServer(serverFolder)
-        Dim archive = NewFolder()
-        Dim account = NewAccount(server, archive)
-        account.NamingConvention = 1
+        Dim archive1 = NewFolder()
+        Dim archive2 = NewFolder()
+        Dim account1 = NewAccount(server, archive1)
+        account1.NamingConvention = 1
+        Dim account2 = NewAccount(server, archive2)
+        account2.NamingConvention = 2
 
         Dim popupTexts As New HashSet(Of String)
-        Dim sync = StartSyncing(account)
+        Dim mostPopups = 0
+        StartSyncing(account1, account2)
         Dim done = WaitFor(Function()
-                               Try
-                                   For Each popup In Application.OpenForms.OfType(Of PopupNotifier)().ToList()
-                                       If popup.Visible Then popupTexts.Add(popup.CurrentAction & "|" & popup.CurrentStage)
-                                   Next
-                               Catch ex As InvalidOperationException
-                               End Try
-                               Return popupTexts.Contains("|" & digiCentralArchiveSync.My.Resources.ArchiveCompleted)
+                               Dim popups = VisiblePopups()
+                               mostPopups = Math.Max(mostPopups, popups.Select(Function(p) p.Top).Distinct().Count())
+                               For Each popup In popups
+                                   popupTexts.Add(popup.CurrentAction & "|" & popup.CurrentStage)
+                               Next
+                               Return SavedLastID(0) = 3 AndAlso SavedLastID(1) = 3 AndAlso Syncings().All(Function(s) s.NextAttempt > Date.Now.AddSeconds(1.2))
                            End Function, 40)
 
-        Assert.That(done, [Is].True, "the popup ends with completed")
-        Assert.That(Directory.GetFiles(archive).Select(Function(f) Path.GetFileName(f)), [Is].EquivalentTo({
+        Assert.That(done, [Is].True, "both accounts fetched every file and then wait")
+        Assert.That(Directory.GetFiles(archive1).Select(Function(f) Path.GetFileName(f)), [Is].EquivalentTo({
             "Driver_20240315143005_DRV0000000001000.ddd", "Workshop_20240315143005_WSC0000000002000.ddd", "Vehicle_20240315143005_WDB9634031L123456.ddd"}))
+        Assert.That(Directory.GetFiles(archive2).Select(Function(f) Path.GetFileName(f)), [Is].EquivalentTo({
+            "DRV0000000001000_15-03-2024_143005_DRIVER.TGD", "WSC0000000002000_15-03-2024_143005_WORKSHOP.TGD", "WDB9634031L123456_15-03-2024_143005_VEHICLE.TGD"}))
         Assert.That(popupTexts, Has.Member(digiCentralArchiveSync.My.Resources.ArchiveVehicleUnit & "|Vehicle_20240315143005_WDB9634031L123456.ddd"))
-        Assert.That(SavedLastID(), [Is].EqualTo(3))
-        Assert.That(sync.ErrorMessage, [Is].Null)
+        Assert.That(popupTexts, Has.Member("|" & digiCentralArchiveSync.My.Resources.ArchiveCompleted), "each batch ends with completed")
+        Assert.That(mostPopups, [Is].EqualTo(2), "the two accounts' popups stack")
+        Assert.That(Syncings().Select(Function(s) s.ErrorMessage), [Has].All.Null)
     End Sub
 
     <Test>
-    Public Sub OverSoapFilesGoIntoTheirLocationFoldersAndThenTheAccountWaits()
+    Public Sub OverSoapFilesGoIntoTheirLocationFoldersQuietlyAndThenTheAccountWaits()
         WriteFile(serverFolder, "Depot A/a.ddd", Card(1, "DRV0000000001000"))
         WriteFile(serverFolder, ".../b.ddd", Card(4, "COM0000000003000"))
         WriteFile(serverFolder, "c.ddd", VehicleUnit("WDB9634031L123456"))
@@ -72,9 +87,17 @@ Public Class SyncingTests
         Dim archive = NewFolder()
         Dim account = NewAccount(server, archive)
         account.UseLocationInPath = True
+        SaveAccounts(account)
+        digiCentralArchiveSync.My.MyApplicationSettingsProperty.ApplicationSettings.ShowNotifications = False
 
-        Dim sync = StartSyncing(account)
-        Assert.That(WaitFor(Function() Directory.GetFiles(archive, "*", SearchOption.AllDirectories).Length = 3, 40), [Is].True)
+        SyncingController.StartMonitor(trayIcon)
+        Dim sync = Syncings().Single()
+        Dim popupShown = False
+        Assert.That(WaitFor(Function()
+                                popupShown = popupShown OrElse VisiblePopups().Any()
+                                Return Directory.GetFiles(archive, "*", SearchOption.AllDirectories).Length = 3
+                            End Function, 40), [Is].True)
+        Assert.That(popupShown, [Is].False, "notifications are off")
         Assert.That(WaitFor(Function() sync.NextAttempt > Date.Now.AddSeconds(1.2)), [Is].True, "an empty poll backs off")
 
         Assert.That(File.Exists(Path.Combine(archive, "Depot A", "C_DRV0000000001000_20240315_1430.DDD")), [Is].True)
