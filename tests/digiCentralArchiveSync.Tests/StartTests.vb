@@ -4,10 +4,6 @@ Imports digiCentralArchiveSync
 <TestFixture>
 Public Class StartTests
 
-    Private Shared Sub RunProgram()
-        digiCentralArchiveSync.My.MyApplication.Main(New String() {})
-    End Sub
-
     <Test>
     Public Sub FirstRunAsksForTheFirstAccountAndCancelEndsTheProgram()
         ResetSettings()

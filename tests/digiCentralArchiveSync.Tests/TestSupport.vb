@@ -133,21 +133,34 @@ Friend Module TestSupport
     End Function
 
     ''' <summary>
-    ''' Runs answer once on this thread as soon as the form that find returns is open, also inside
-    ''' a modal loop; the returned timer is stopped once it has answered.
+    ''' Runs answerWith once on this thread as soon as find returns a form, also inside a modal
+    ''' loop; after a minute without one it gives up, so that it cannot answer another test.
     ''' </summary>
-    Public Function Answer(find As Func(Of Form), answerWith As Action(Of Form)) As Windows.Forms.Timer
+    Public Sub Answer(find As Func(Of Form), answerWith As Action(Of Form))
         Dim timer As New Windows.Forms.Timer With {.Interval = 50}
+        Dim deadline = Date.Now.AddMinutes(1)
         AddHandler timer.Tick, Sub()
                                    Dim form = find()
-                                   If form IsNot Nothing Then
-                                       timer.Stop()
-                                       answerWith(form)
-                                   End If
+                                   If form IsNot Nothing OrElse Date.Now > deadline Then timer.Stop()
+                                   If form IsNot Nothing Then answerWith(form)
                                End Sub
         timer.Start()
-        Return timer
-    End Function
+    End Sub
+
+    ''' <summary>
+    ''' Runs the program's own Sub Main. A program still running after two minutes is ended, so
+    ''' that a broken job fails its test instead of hanging the run.
+    ''' </summary>
+    Public Sub RunProgram()
+        Dim watchdog As New Windows.Forms.Timer With {.Interval = 120000}
+        AddHandler watchdog.Tick, Sub()
+                                      watchdog.Stop()
+                                      Application.Exit()
+                                  End Sub
+        watchdog.Start()
+        digiCentralArchiveSync.My.MyApplication.Main(New String() {})
+        watchdog.Stop()
+    End Sub
 
 End Module
 

@@ -28,7 +28,7 @@ Public Class UpgradeTests
     ''' Starts the program with one saved account, runs whenMonitoring once the monitor runs, and
     ''' exits once done says so and no upgrade check is under way.
     ''' </summary>
-    Private Sub RunProgram(nextCheck As Date, whenMonitoring As Action(Of SplashScreen), done As Func(Of Boolean))
+    Private Sub RunProgramWith(nextCheck As Date, whenMonitoring As Action(Of SplashScreen), done As Func(Of Boolean))
         SaveAccounts(NewAccount(server, NewFolder()))
         digiCentralArchiveSync.My.MyApplicationSettingsProperty.ApplicationSettings.NextCheckForUpdates = nextCheck
         AppSettings.SaveSettings()
@@ -39,7 +39,7 @@ Public Class UpgradeTests
                    Answer(Function() If(done() AndAlso Not CBool(GetPrivate(f, "isInEvent")), f, Nothing),
                           Sub(splash) DirectCast(splash, SplashScreen).ExitToolStripMenuItem.PerformClick())
                End Sub)
-        digiCentralArchiveSync.My.MyApplication.Main(New String() {})
+        RunProgram()
     End Sub
 
     Private Function NewerVersion() As String
@@ -54,7 +54,7 @@ Public Class UpgradeTests
                                                               DirectCast(GetPrivate(box, "checkDoNotAsk"), CheckBox).Checked = True
                                                               DirectCast(box, SoftwareUpgrade).buttonCancel.PerformClick()
                                                           End Sub)
-        RunProgram(Date.Now.AddDays(1), Sub(splash) splash.UpgradesToolStripMenuItem.PerformClick(), Function() prompt IsNot Nothing)
+        RunProgramWith(Date.Now.AddDays(1), Sub(splash) splash.UpgradesToolStripMenuItem.PerformClick(), Function() prompt IsNot Nothing)
 
         Assert.That(prompt, [Does].Contain(NewerVersion()))
         Assert.That(AppSettings.Load().DoNotAskVersion, [Is].EqualTo(server.UpgradeVersion), "that version is skipped")
@@ -67,7 +67,7 @@ Public Class UpgradeTests
                                                               offered = True
                                                               DirectCast(box.Controls.Find("buttonRemind", True).Single(), Button).PerformClick()
                                                           End Sub)
-        RunProgram(Date.MinValue, Sub(splash) Return, Function() offered)
+        RunProgramWith(Date.MinValue, Sub(splash) Return, Function() offered)
 
         Assert.That(offered, [Is].True)
         Assert.That(AppSettings.Load().NextCheckForUpdates, [Is].EqualTo(Date.Today.AddDays(1)))
@@ -84,7 +84,7 @@ Public Class UpgradeTests
                                                                                                End Sub)
                                                               box.AcceptButton.PerformClick()
                                                           End Sub)
-        RunProgram(Date.MinValue, Sub(splash) Return, Function() shown IsNot Nothing)
+        RunProgramWith(Date.MinValue, Sub(splash) Return, Function() shown IsNot Nothing)
 
         Assert.That(shown, [Does].Contain("/bin/false"))
     End Sub
@@ -98,7 +98,7 @@ Public Class UpgradeTests
                                              message.Close()
                                          End Sub)
         server = StartServer(NewFolder())
-        RunProgram(Date.Now.AddDays(1), Sub(splash) splash.UpgradesToolStripMenuItem.PerformClick(), Function() shown IsNot Nothing)
+        RunProgramWith(Date.Now.AddDays(1), Sub(splash) splash.UpgradesToolStripMenuItem.PerformClick(), Function() shown IsNot Nothing)
 
         Assert.That(shown, [Is].Not.Empty)
     End Sub
