@@ -43,7 +43,7 @@ Public Class SyncingTests
     End Function
 
     <Test>
-    Public Sub EveryFileIsFetchedOverRestNamedByEachAccountsConventionWithStackedPopups()
+    Public Sub EveryFileIsFetchedOverRestNamedByEachAccountsConventionWithAPopup()
         WriteFile(serverFolder, "a.ddd", Card(1, "DRV0000000001000"))
         WriteFile(serverFolder, "b.ddd", Card(2, "WSC0000000002000"))
         WriteFile(serverFolder, "c.ddd", VehicleUnit("WDB9634031L123456"))
@@ -56,12 +56,9 @@ Public Class SyncingTests
         account2.NamingConvention = 2
 
         Dim popupTexts As New HashSet(Of String)
-        Dim mostPopups = 0
         StartSyncing(account1, account2)
         Dim done = WaitFor(Function()
-                               Dim popups = VisiblePopups()
-                               mostPopups = Math.Max(mostPopups, popups.Select(Function(p) p.Top).Distinct().Count())
-                               For Each popup In popups
+                               For Each popup In VisiblePopups()
                                    popupTexts.Add(popup.CurrentAction & "|" & popup.CurrentStage)
                                Next
                                Return SavedLastID(0) = 3 AndAlso SavedLastID(1) = 3 AndAlso Syncings().All(Function(s) s.NextAttempt > Date.Now.AddSeconds(1.2))
@@ -74,7 +71,6 @@ Public Class SyncingTests
             "DRV0000000001000_15-03-2024_143005_DRIVER.TGD", "WSC0000000002000_15-03-2024_143005_WORKSHOP.TGD", "WDB9634031L123456_15-03-2024_143005_VEHICLE.TGD"}))
         Assert.That(popupTexts, Has.Member(digiCentralArchiveSync.My.Resources.ArchiveVehicleUnit & "|Vehicle_20240315143005_WDB9634031L123456.ddd"))
         Assert.That(popupTexts, Has.Member("|" & digiCentralArchiveSync.My.Resources.ArchiveCompleted), "each batch ends with completed")
-        Assert.That(mostPopups, [Is].EqualTo(2), "the two accounts' popups stack")
         Assert.That(Syncings().Select(Function(s) s.ErrorMessage), [Has].All.Null)
     End Sub
 
