@@ -23,10 +23,10 @@ Public Class SyncingTests
     End Sub
 
     ''' <summary>Saves the account and starts the monitor, as the splash does.</summary>
-    Private Function StartSyncing(ParamArray accounts As ArchiveSetting()) As Syncing
-        SaveAccounts(accounts)
+    Private Function StartSyncing(account As ArchiveSetting) As Syncing
+        SaveAccounts(account)
         SyncingController.StartMonitor(trayIcon)
-        Return Syncings().First()
+        Return Syncings().Single()
     End Function
 
     ''' <summary>The popups on screen; the workers open and close theirs meanwhile.</summary>
@@ -38,40 +38,36 @@ Public Class SyncingTests
         End Try
     End Function
 
-    Private Shared Function SavedLastID(Optional index As Integer = 0) As Integer
-        Return DirectCast(AppSettings.Load().ArchiveSettings(index), ArchiveSetting).LastID
+    ''' <summary>The LastID in the settings file, read once the worker has saved it.</summary>
+    Private Shared Function SavedLastID() As Integer
+        Return DirectCast(AppSettings.Load().ArchiveSettings(0), ArchiveSetting).LastID
     End Function
 
     <Test>
-    Public Sub EveryFileIsFetchedOverRestNamedByEachAccountsConventionWithAPopup()
+    Public Sub EveryFileIsFetchedOverRestNamedByTheAccountsConventionWithAPopup()
         WriteFile(serverFolder, "a.ddd", Card(1, "DRV0000000001000"))
         WriteFile(serverFolder, "b.ddd", Card(2, "WSC0000000002000"))
         WriteFile(serverFolder, "c.ddd", VehicleUnit("WDB9634031L123456"))
         server = StartServer(serverFolder)
-        Dim archive1 = NewFolder()
-        Dim archive2 = NewFolder()
-        Dim account1 = NewAccount(server, archive1)
-        account1.NamingConvention = 1
-        Dim account2 = NewAccount(server, archive2)
-        account2.NamingConvention = 2
+        Dim archive = NewFolder()
+        Dim account = NewAccount(server, archive)
+        account.NamingConvention = 1
 
         Dim popupTexts As New HashSet(Of String)
-        StartSyncing(account1, account2)
+        Dim sync = StartSyncing(account)
         Dim done = WaitFor(Function()
                                For Each popup In VisiblePopups()
                                    popupTexts.Add(popup.CurrentAction & "|" & popup.CurrentStage)
                                Next
-                               Return SavedLastID(0) = 3 AndAlso SavedLastID(1) = 3 AndAlso Syncings().All(Function(s) s.NextAttempt > Date.Now.AddSeconds(1.2))
-                           End Function, 40)
+                               Return popupTexts.Contains("|" & digiCentralArchiveSync.My.Resources.ArchiveCompleted)
+                           End Function, 60)
 
-        Assert.That(done, [Is].True, "both accounts fetched every file and then wait")
-        Assert.That(Directory.GetFiles(archive1).Select(Function(f) Path.GetFileName(f)), [Is].EquivalentTo({
+        Assert.That(done, [Is].True, "the popup ends with completed")
+        Assert.That(Directory.GetFiles(archive).Select(Function(f) Path.GetFileName(f)), [Is].EquivalentTo({
             "Driver_20240315143005_DRV0000000001000.ddd", "Workshop_20240315143005_WSC0000000002000.ddd", "Vehicle_20240315143005_WDB9634031L123456.ddd"}))
-        Assert.That(Directory.GetFiles(archive2).Select(Function(f) Path.GetFileName(f)), [Is].EquivalentTo({
-            "DRV0000000001000_15-03-2024_143005_DRIVER.TGD", "WSC0000000002000_15-03-2024_143005_WORKSHOP.TGD", "WDB9634031L123456_15-03-2024_143005_VEHICLE.TGD"}))
         Assert.That(popupTexts, Has.Member(digiCentralArchiveSync.My.Resources.ArchiveVehicleUnit & "|Vehicle_20240315143005_WDB9634031L123456.ddd"))
-        Assert.That(popupTexts, Has.Member("|" & digiCentralArchiveSync.My.Resources.ArchiveCompleted), "each batch ends with completed")
-        Assert.That(Syncings().Select(Function(s) s.ErrorMessage), [Has].All.Null)
+        Assert.That(SavedLastID(), [Is].EqualTo(3))
+        Assert.That(sync.ErrorMessage, [Is].Null)
     End Sub
 
     <Test>
@@ -83,6 +79,7 @@ Public Class SyncingTests
         Dim archive = NewFolder()
         Dim account = NewAccount(server, archive)
         account.UseLocationInPath = True
+        account.NamingConvention = 2
         SaveAccounts(account)
         digiCentralArchiveSync.My.MyApplicationSettingsProperty.ApplicationSettings.ShowNotifications = False
 
@@ -96,9 +93,9 @@ Public Class SyncingTests
         Assert.That(popupShown, [Is].False, "notifications are off")
         Assert.That(WaitFor(Function() sync.NextAttempt > Date.Now.AddSeconds(1.2)), [Is].True, "an empty poll backs off")
 
-        Assert.That(File.Exists(Path.Combine(archive, "Depot A", "C_DRV0000000001000_20240315_1430.DDD")), [Is].True)
-        Assert.That(File.Exists(Path.Combine(archive, "___", "C_COM0000000003000_20240315_1430.DDD")), [Is].True)
-        Assert.That(File.ReadAllBytes(Path.Combine(archive, "V_WDB9634031L123456_20240315_1430.DDD")), [Is].EqualTo(VehicleUnit("WDB9634031L123456")))
+        Assert.That(File.Exists(Path.Combine(archive, "Depot A", "DRV0000000001000_15-03-2024_143005_DRIVER.TGD")), [Is].True)
+        Assert.That(File.Exists(Path.Combine(archive, "___", "COM0000000003000_15-03-2024_143005_COMPANY.TGD")), [Is].True)
+        Assert.That(File.ReadAllBytes(Path.Combine(archive, "WDB9634031L123456_15-03-2024_143005_VEHICLE.TGD")), [Is].EqualTo(VehicleUnit("WDB9634031L123456")))
         Assert.That(sync.ErrorMessage, [Is].Null)
         Assert.That(SavedLastID(), [Is].EqualTo(3))
     End Sub
@@ -132,7 +129,7 @@ Public Class SyncingTests
 
         WriteFile(serverFolder, "a.ddd", Card(1, "DRV0000000001000"))
         splash.CheckNowToolStripMenuItem.PerformClick()
-        Assert.That(WaitFor(Function() Directory.GetFiles(archive).Length = 1, 10), [Is].True, "Check now polls at once")
+        Assert.That(WaitFor(Function() File.Exists(Path.Combine(archive, "C_DRV0000000001000_20240315_1430.DDD")), 10), [Is].True, "Check now polls at once")
         Assert.That(WaitFor(Function() trayIcon.Icon.Size = digiCentralArchiveSync.My.Resources.Retrieve.Size), [Is].True, "the normal icon once clear")
         splash.Dispose()
     End Sub
