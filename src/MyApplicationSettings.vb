@@ -44,6 +44,7 @@ Namespace My
 
         Public Shared ReadOnly Property IsDefaults As Boolean
             Get
+                ' Loading first lets a settings file already saved end the defaults.
                 Dim loaded = MyApplicationSettingsProperty.ApplicationSettings
                 Return _isDefaults
             End Get
