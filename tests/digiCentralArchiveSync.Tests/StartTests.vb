@@ -29,8 +29,7 @@ Public Class StartTests
             SaveAccounts(NewAccount(server, NewFolder()), NewAccount(server, NewFolder()))
             Dim workersAtStart As List(Of Syncing) = Nothing
             Dim splash As SplashScreen = Nothing
-            Dim upgradeTimer = Function(f As Form) DirectCast(GetPrivate(f, "timerSoftwareUpgrade"), Windows.Forms.Timer)
-            Answer(Function() Application.OpenForms.OfType(Of SplashScreen)().FirstOrDefault(Function(f) Not f.Visible AndAlso upgradeTimer(f).Enabled),
+            Answer(AddressOf MonitoringSplash,
                    Sub(f)
                        workersAtStart = Syncings()
                        splash = DirectCast(f, SplashScreen)

@@ -119,6 +119,12 @@ Friend Module TestSupport
         Return True
     End Function
 
+    ''' <summary>The splash once the monitor runs: hidden, with its upgrade timer on.</summary>
+    Public Function MonitoringSplash() As Form
+        Return Application.OpenForms.OfType(Of SplashScreen)().FirstOrDefault(
+            Function(f) Not f.Visible AndAlso DirectCast(GetPrivate(f, "timerSoftwareUpgrade"), Windows.Forms.Timer).Enabled)
+    End Function
+
     Public Function OpenForm(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
     End Function

@@ -32,8 +32,7 @@ Public Class UpgradeTests
         SaveAccounts(NewAccount(server, NewFolder()))
         digiCentralArchiveSync.My.MyApplicationSettingsProperty.ApplicationSettings.NextCheckForUpdates = nextCheck
         AppSettings.SaveSettings()
-        Dim upgradeTimer = Function(f As Form) DirectCast(GetPrivate(f, "timerSoftwareUpgrade"), Windows.Forms.Timer)
-        Answer(Function() Application.OpenForms.OfType(Of SplashScreen)().FirstOrDefault(Function(f) Not f.Visible AndAlso upgradeTimer(f).Enabled),
+        Answer(AddressOf MonitoringSplash,
                Sub(f)
                    whenMonitoring(DirectCast(f, SplashScreen))
                    Answer(Function() If(done() AndAlso Not CBool(GetPrivate(f, "isInEvent")), f, Nothing),
