@@ -131,10 +131,10 @@ Public Class Profiles
 		Options.ArchiveSetting = New ArchiveSetting
 
 		If Options.ShowDialog() = Windows.Forms.DialogResult.OK Then
+			' DrawItem writes hotspots(e.Index), and may draw the new item during Add, so the array
+			' has to grow before the list does.
+			Array.Resize(Me.hotspots, Me.ListBox.Items.Count + 1)
 			Me.ListBox.Items.Add(Options.ArchiveSetting)
-
-			' DrawItem writes hotspots(e.Index), so the array has to grow with the list.
-			Array.Resize(Me.hotspots, Me.ListBox.Items.Count)
 
 			Me.butApply.Enabled = True
 		End If

@@ -50,6 +50,33 @@ Public Class ProfilesTests
     End Sub
 
     <Test>
+    Public Sub AddGoesThroughTheOptionsDialogAndApplySavesBothAccounts()
+        SaveAccounts(Saved("1"))
+        Dim added = NewFolder()
+        Using form As New Profiles()
+            form.Show()
+            Answer(Function() OpenForm(Of Options)(), Sub(f)
+                                                         Dim options = DirectCast(f, Options)
+                                                         options.txtAccountID.Text = "2"
+                                                         options.txtUsername.Text = "user2"
+                                                         options.txtServerURL.Text = "archive.example"
+                                                         options.txtArchiveFolder.Text = added
+                                                         options.chkRetrieveAll.Checked = True
+                                                         options.butOK.PerformClick()
+                                                     End Sub)
+            form.AddToolStripButton.PerformClick()
+            form.Refresh()
+
+            Assert.That(form.ListBox.Items.Cast(Of ArchiveSetting)().Select(Function(a) a.AccountID), [Is].EqualTo({"1", "2"}))
+            Assert.That(DirectCast(GetPrivate(form, "hotspots"), Rectangle())(1).IsEmpty, [Is].False, "the new item's folder link is drawn")
+            form.butApply.PerformClick()
+        End Using
+
+        Dim reloaded = AppSettings.Load()
+        Assert.That(reloaded.ArchiveSettings.Cast(Of ArchiveSetting)().Select(Function(a) a.AccountID), [Is].EqualTo({"1", "2"}))
+    End Sub
+
+    <Test>
     Public Sub WhatOneRunSavesTheNextLoadReads()
         ResetSettings()
         Assert.That(AppSettings.IsDefaults, [Is].True)
