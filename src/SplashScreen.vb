@@ -215,7 +215,7 @@ EndOfUpgradeCheck:
             Case sender Is OptionsToolStripMenuItem
                 SyncingController.StopMonitor()
 
-                If CollectionHelper.Exists(Application.OpenForms, "Settings") Then
+                If CollectionHelper.Exists(Application.OpenForms, "Profiles") Then
                     Profiles.Activate()
                 Else
                     Profiles.ShowDialog()

@@ -115,4 +115,41 @@ Public Class ProfilesTests
         End Using
     End Sub
 
+    <Test>
+    Public Sub OptionsChosenAgainLeavesTheOpenAccountsDialogAndClosingItRestartsTheMonitor()
+        Dim server = StartServer(NewFolder())
+        Try
+            SaveAccounts(NewAccount(server, NewFolder()))
+            Dim splash As SplashScreen = Nothing
+            Dim secondClick As Exception = Nothing
+            Dim profilesOpen As Integer
+            Dim workersAfter As List(Of Syncing) = Nothing
+            Answer(Function() OpenForm(Of Profiles)(),
+                   Sub(f)
+                       Try
+                           splash.OptionsToolStripMenuItem.PerformClick()
+                       Catch ex As Exception
+                           secondClick = ex
+                       End Try
+                       profilesOpen = Application.OpenForms.OfType(Of Profiles)().Count(Function(p) p.Visible)
+                       DirectCast(f, Profiles).butCancel.PerformClick()
+                   End Sub)
+            Answer(AddressOf MonitoringSplash,
+                   Sub(f)
+                       splash = DirectCast(f, SplashScreen)
+                       Dim workersBefore = Syncings()
+                       splash.OptionsToolStripMenuItem.PerformClick()
+                       If Syncings() IsNot workersBefore Then workersAfter = Syncings()
+                       splash.ExitToolStripMenuItem.PerformClick()
+                   End Sub)
+            RunProgram()
+
+            Assert.That(secondClick, [Is].Null)
+            Assert.That(profilesOpen, [Is].EqualTo(1), "the accounts dialog stays open, once")
+            Assert.That(workersAfter, [Has].Count.EqualTo(1), "the monitor runs again after the dialog")
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
 End Class
