@@ -34,7 +34,7 @@ Public Class WebService
         }
 
         httpClient = New HttpClient(handler) With {
-            .BaseAddress = New Uri($"https://{ArchiveSetting.ServerURL}")
+            .BaseAddress = New Uri($"{If(ArchiveSetting.ServerSSL, "https", "http")}://{ArchiveSetting.ServerURL}")
         }
 
         UsingConnectionType = Task.Run(Function() TestConnection(ArchiveSetting.AccountID, ArchiveSetting.Username, ArchiveSetting.Password)).Result
@@ -154,6 +154,8 @@ Public Class WebService
                 End If
             ElseIf responseGetToken.StatusCode = System.Net.HttpStatusCode.Unauthorized Then
                 Throw New ApplicationException(My.Resources.LoginFailed)
+            Else
+                Throw New ApplicationException($"Error: {responseGetToken.StatusCode:d} {responseGetToken.ReasonPhrase}")
             End If
 
         ElseIf UsingConnectionType = ConnectionType.SOAP Then
@@ -186,6 +188,8 @@ Public Class WebService
 
             ElseIf responseGetToken.StatusCode = System.Net.HttpStatusCode.Unauthorized Then
                 Throw New ApplicationException(My.Resources.LoginFailed)
+            Else
+                Throw New ApplicationException($"Error: {responseGetToken.StatusCode:d} {responseGetToken.ReasonPhrase}")
             End If
 
         ElseIf UsingConnectionType = ConnectionType.SOAP Then

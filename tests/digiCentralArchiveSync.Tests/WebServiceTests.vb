@@ -13,6 +13,10 @@ Public Class WebServiceTests
             Dim soap = NewAccount(soapServer, NewFolder())
             Assert.That(New WebService(rest).UsingConnectionType, [Is].EqualTo(WebService.ConnectionType.REST))
             Assert.That(New WebService(soap).UsingConnectionType, [Is].EqualTo(WebService.ConnectionType.SOAP))
+            Dim plain = NewAccount(soapServer, NewFolder())
+            plain.ServerSSL = False
+            plain.ServerURL = "localhost:" & soapServer.HttpPort
+            Assert.That(New WebService(plain).UsingConnectionType, [Is].EqualTo(WebService.ConnectionType.SOAP), "without SSL, over http")
 
             rest.Password = "wrong"
             soap.Password = "wrong"
