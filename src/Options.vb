@@ -125,8 +125,8 @@ Public NotInheritable Class Options
 #Region " Form Controls "
 
     Private Sub butOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butOK.Click
-        ' The dialog closes only if Apply is disabled at this point; otherwise it stays open with
-        ' Apply still enabled.
+        ' The dialog closes if Apply is disabled at this point. An Apply still waiting for the
+        ' server's highest ID closes it itself once it succeeds; a failed one leaves it open.
         Me.Invoke(New System.EventHandler(AddressOf butApply_Click))
 
         If Not butApply.Enabled Then
@@ -334,8 +334,9 @@ Public NotInheritable Class Options
                     Exit Sub
                 End Try
 
-                ' Reached only when every step succeeded.
+                ' Reached only when every step succeeded. OK invokes Apply with the form as sender.
                 Me.butApply.Enabled = False
+                If sender Is Me Then DialogResult = Windows.Forms.DialogResult.OK
             End Using
 
         End If

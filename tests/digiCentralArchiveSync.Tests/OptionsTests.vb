@@ -87,7 +87,7 @@ Public Class OptionsTests
     End Sub
 
     <Test>
-    Public Sub ApplyStoresTheServersHighestIDAsLastID()
+    Public Sub OkStoresTheServersHighestIDAsLastIDAndCloses()
         Dim serverFolder = NewFolder()
         WriteFile(serverFolder, "a.ddd", Card(1, "DRV0000000001000"))
         WriteFile(serverFolder, "b.ddd", Card(2, "WSC0000000002000"))
@@ -96,10 +96,11 @@ Public Class OptionsTests
         ShowOptions(setting)
         form.txtServerURL.Text = "localhost:" & server.HttpsPort
 
-        form.butApply.PerformClick()
+        form.butOK.PerformClick()
 
         Assert.That(WaitFor(Function() Not form.butApply.Enabled), [Is].True)
         Assert.That(setting.LastID, [Is].EqualTo(2))
+        Assert.That(form.DialogResult, [Is].EqualTo(DialogResult.OK), "OK closes once the lookup is done")
     End Sub
 
     <Test>
