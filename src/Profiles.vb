@@ -251,7 +251,7 @@ Public Class Profiles
 				Dim folder As String = ""
 
 				Try
-					folder = DirectCast(My.MyApplicationSettingsProperty.ApplicationSettings.ArchiveSettings(index), ArchiveSetting).ArchiveFolder
+					folder = DirectCast(Me.ListBox.Items(index), ArchiveSetting).ArchiveFolder
 					Process.Start(folder)
 				Catch ex As Exception
 					Dim message As String = String.Format(My.Resources.ArchiveFolderError, folder)

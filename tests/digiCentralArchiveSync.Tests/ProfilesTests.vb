@@ -68,7 +68,16 @@ Public Class ProfilesTests
             form.Refresh()
 
             Assert.That(form.ListBox.Items.Cast(Of ArchiveSetting)().Select(Function(a) a.AccountID), [Is].EqualTo({"1", "2"}))
-            Assert.That(DirectCast(GetPrivate(form, "hotspots"), Rectangle())(1).IsEmpty, [Is].False, "the new item's folder link is drawn")
+            Dim link = DirectCast(GetPrivate(form, "hotspots"), Rectangle())(1)
+            Assert.That(link.IsEmpty, [Is].False, "the new item's folder link is drawn")
+            Dim shown As String = Nothing
+            Answer(AddressOf OpenMessageBox, Sub(box)
+                                                 shown = MessageText(box)
+                                                 box.Close()
+                                             End Sub)
+            GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.ListBox,
+                {New MouseEventArgs(MouseButtons.Left, 1, link.X + 1, form.ListBox.GetItemRectangle(1).Y + link.Y + 1, 0)})
+            Assert.That(shown, [Does].Contain(added), "the link opens the new account's folder, not yet saved")
             form.butApply.PerformClick()
         End Using
 
