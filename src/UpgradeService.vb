@@ -27,8 +27,8 @@ Public Class UpgradeService
     Private Sub ConnectToServer(ByVal ws As Service)
         ws.Timeout = My.Settings.WebServiceTimeout
 
-        Dim ArchiveSetting As ArchiveSetting = My.ApplicationSettings.ArchiveSettings.Item(0)
-        If My.ApplicationSettings.ArchiveSettings.Count > 0 AndAlso ArchiveSetting.UseProxy Then
+        Dim ArchiveSetting As ArchiveSetting = If(My.ApplicationSettings.ArchiveSettings.Count > 0, My.ApplicationSettings.ArchiveSettings.Item(0), Nothing)
+        If ArchiveSetting IsNot Nothing AndAlso ArchiveSetting.UseProxy Then
             Dim Proxy As New WebProxy()
             Dim Builder As New UriBuilder()
             Builder.Host = My.ApplicationSettings.ArchiveSettings.Item(0).ProxyServer

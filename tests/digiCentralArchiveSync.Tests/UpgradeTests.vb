@@ -89,6 +89,13 @@ Public Class UpgradeTests
     End Sub
 
     <Test>
+    Public Sub TheServiceIsAskedWithNoAccountSaved()
+        ResetSettings()
+        Dim info = digiCentralArchiveSync.My.MyProject.Application.Info
+        Assert.That(New UpgradeService().IsApplicationUpgradeAvailable(info.Title, CByte(info.Version.Major), CByte(info.Version.Minor)), [Is].True)
+    End Sub
+
+    <Test>
     Public Sub AnUpgradeCheckAskedForShowsWhyTheServiceFailed()
         server.Stop()
         Dim shown As String = Nothing
