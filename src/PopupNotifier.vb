@@ -103,9 +103,9 @@ Partial Public Class PopupNotifier
             Application.DoEvents()
         Else
             MyBase.Show(owner)
-            ' The fade timer is created only on the first Show. It waits 1000 ms, then ticks every
-            ' 100 ms.
-            fadeTimer = New System.Threading.Timer(AddressOf Fade_Callback)
+            ' The fade timer is created only on the first Show; a Show after Hide reuses it. It
+            ' waits 1000 ms, then ticks every 100 ms.
+            If fadeTimer Is Nothing Then fadeTimer = New System.Threading.Timer(AddressOf Fade_Callback)
             fadeTimer.Change(1000, 100)
         End If
     End Sub
@@ -276,6 +276,7 @@ Partial Public Class PopupNotifier
         Set(ByVal value As String)
             _title = value
             AdjustWidth(value, TitleFontFamily)
+            Invalidate()
         End Set
     End Property
     Private _title As String
@@ -352,7 +353,9 @@ Partial Public Class PopupNotifier
     Private Sub PaintCloseBox(ByVal g As Graphics)
         ' Draw highlight
         If MouseOverCloseBox Then
-            g.FillRectangle(New SolidBrush(Color.FromArgb(255, 238, 194)), CloseBox)
+            Using highlightBrush As New SolidBrush(Color.FromArgb(255, 238, 194))
+                g.FillRectangle(highlightBrush, CloseBox)
+            End Using
             g.DrawRectangle(SystemPens.ControlDarkDark, CloseBox)
         End If
 

@@ -46,8 +46,9 @@ Namespace ObveRix.Utilities
 		Private Function FontFamilyExists(ByVal name As String) As Boolean
 			Try
 				' The FontFamily constructor throws when the family is not installed.
-				Dim testFamily As New FontFamily(name)
-				Return True
+				Using testFamily As New FontFamily(name)
+					Return True
+				End Using
 			Catch
 				Return False
 			End Try
