@@ -51,12 +51,12 @@ Public NotInheritable Class ArchiveSetting
 		Get
 			If PasswordEncrypted Is Nothing Then Return Nothing
 
-			Dim x = ProtectedData.Unprotect(PasswordEncrypted, entropy, DataProtectionScope.LocalMachine)
-			Return UnicodeEncoding.Unicode.GetString(x)
+			Dim bytes = ProtectedData.Unprotect(PasswordEncrypted, entropy, DataProtectionScope.LocalMachine)
+			Return UnicodeEncoding.Unicode.GetString(bytes)
 		End Get
 		Set(value As String)
-			Dim x = UnicodeEncoding.Unicode.GetBytes(value)
-			PasswordEncrypted = ProtectedData.Protect(x, entropy, DataProtectionScope.LocalMachine)
+			Dim bytes = UnicodeEncoding.Unicode.GetBytes(value)
+			PasswordEncrypted = ProtectedData.Protect(bytes, entropy, DataProtectionScope.LocalMachine)
 		End Set
 	End Property
 
@@ -65,12 +65,12 @@ Public NotInheritable Class ArchiveSetting
 		Get
 			If ProxyPasswordEncrypted Is Nothing Then Return Nothing
 
-			Dim p = ProtectedData.Unprotect(ProxyPasswordEncrypted, entropy, DataProtectionScope.LocalMachine)
-			Return UnicodeEncoding.Unicode.GetString(p)
+			Dim bytes = ProtectedData.Unprotect(ProxyPasswordEncrypted, entropy, DataProtectionScope.LocalMachine)
+			Return UnicodeEncoding.Unicode.GetString(bytes)
 		End Get
 		Set(value As String)
-			Dim x = UnicodeEncoding.Unicode.GetBytes(value)
-			ProxyPasswordEncrypted = ProtectedData.Protect(x, entropy, DataProtectionScope.LocalMachine)
+			Dim bytes = UnicodeEncoding.Unicode.GetBytes(value)
+			ProxyPasswordEncrypted = ProtectedData.Protect(bytes, entropy, DataProtectionScope.LocalMachine)
 		End Set
 	End Property
 

@@ -15,16 +15,16 @@ Module Cryptography
         ByVal initVector As String, ByVal keySize As Integer) As Byte()
 
         Dim key As New Rfc2898DeriveBytes(passPhrase, Encoding.ASCII.GetBytes(saltValue))
-        Dim set1 As New RijndaelManaged
+        Dim rijndael As New RijndaelManaged
 
-        set1.Key = key.GetBytes(keySize / 8)
-        set1.IV = Encoding.ASCII.GetBytes(initVector)
+        rijndael.Key = key.GetBytes(keySize / 8)
+        rijndael.IV = Encoding.ASCII.GetBytes(initVector)
 
 
         ' Now perform the encryption 
         Using memoryStream As New MemoryStream()
 
-            Dim cryptoStream As New CryptoStream(memoryStream, set1.CreateEncryptor(), CryptoStreamMode.Write)
+            Dim cryptoStream As New CryptoStream(memoryStream, rijndael.CreateEncryptor(), CryptoStreamMode.Write)
 
             cryptoStream.Write(data, 0, data.Length)
             cryptoStream.FlushFinalBlock()
@@ -41,24 +41,24 @@ Module Cryptography
         ByVal initVector As String, ByVal keySize As Integer) As Byte()
 
         Dim key As New Rfc2898DeriveBytes(passPhrase, Encoding.ASCII.GetBytes(saltValue))
-        Dim set1 As New RijndaelManaged
+        Dim rijndael As New RijndaelManaged
 
-        set1.Key = key.GetBytes(keySize / 8)
-        set1.IV = Encoding.ASCII.GetBytes(initVector)
+        rijndael.Key = key.GetBytes(keySize / 8)
+        rijndael.IV = Encoding.ASCII.GetBytes(initVector)
 
 
         ' Now perform the decryption 
         Using memoryStream As New MemoryStream(cipher)
 
-            Dim cryptoStream As New CryptoStream(memoryStream, set1.CreateDecryptor(), CryptoStreamMode.Read)
-            Dim ciphertext As Byte() = New Byte(cipher.Length - 1) {}
+            Dim cryptoStream As New CryptoStream(memoryStream, rijndael.CreateDecryptor(), CryptoStreamMode.Read)
+            Dim plainBytes As Byte() = New Byte(cipher.Length - 1) {}
 
-            Dim lenght As Integer = cryptoStream.Read(ciphertext, 0, ciphertext.Length)
+            Dim length As Integer = cryptoStream.Read(plainBytes, 0, plainBytes.Length)
 
             cryptoStream.Close()
 
-            Dim readBytes As Byte() = New Byte(lenght - 1) {}
-            Array.Copy(ciphertext, readBytes, lenght)
+            Dim readBytes As Byte() = New Byte(length - 1) {}
+            Array.Copy(plainBytes, readBytes, length)
             Return readBytes
         End Using
 

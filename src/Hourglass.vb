@@ -27,13 +27,13 @@ Public Class Hourglass
             ' WM_SETCURSOR again.
             If value <> System.Windows.Forms.Application.UseWaitCursor Then
                 System.Windows.Forms.Application.UseWaitCursor = value
-                Dim Form As Form = Form.ActiveForm
-                If Not Form Is Nothing Then
+                Dim activeForm As Form = Form.ActiveForm
+                If Not activeForm Is Nothing Then
                     ' WM_SETCURSOR is sent only from the active form's own thread, so the cursor
                     ' updates now rather than on the next mouse move.
-                    If Form.InvokeRequired = False Then
-                        If Form.Handle <> CType(1, IntPtr) Then
-                            SendMessage(CType(Form.Handle, Integer), WM_SETCURSOR, CType(Form.Handle, Integer), 1)
+                    If activeForm.InvokeRequired = False Then
+                        If activeForm.Handle <> CType(1, IntPtr) Then
+                            SendMessage(CType(activeForm.Handle, Integer), WM_SETCURSOR, CType(activeForm.Handle, Integer), 1)
                         End If
                     End If
                 End If

@@ -66,7 +66,7 @@ Public NotInheritable Class Options
 
             ' Setting Checked to the value it already holds raises no CheckedChanged, so the
             ' handler is run directly to make lblProtocol match the loaded SSL flag.
-            Me.Invoke(New EventHandler(AddressOf chkServerSSL_CheckChanged))
+            Me.Invoke(New EventHandler(AddressOf chkServerSSL_CheckedChanged))
 
 
             ' The proxy box is set before the identification options because its handler resets
@@ -135,7 +135,7 @@ Public NotInheritable Class Options
 
     End Sub
 
-    Private Sub chkServerSSL_CheckChanged(sender As Object, e As EventArgs) Handles chkServerSSL.CheckedChanged
+    Private Sub chkServerSSL_CheckedChanged(sender As Object, e As EventArgs) Handles chkServerSSL.CheckedChanged
 
         If chkServerSSL.Checked Then
             lblProtocol.Text = "https://"
@@ -203,17 +203,17 @@ Public NotInheritable Class Options
         If e.Row = 4 OrElse e.Row = 8 Then
 
             'draw a solid line
-            Dim r As Rectangle = e.CellBounds, x As Integer, y As Integer
+            Dim r As Rectangle = e.CellBounds, startOffset As Integer, endOffset As Integer
 
             ' The line starts 3 px into column 0 and ends 6 px short in the other columns; the
             ' other offset stays 0.
             If e.Column = 0 Then
-                x = 3
+                startOffset = 3
             Else
-                y = -6
+                endOffset = -6
             End If
 
-            e.Graphics.DrawLine(SystemPens.ControlDark, r.Left + x, r.Top + (r.Bottom - r.Top) \ 2, r.Right + y, r.Top + (r.Bottom - r.Top) \ 2)
+            e.Graphics.DrawLine(SystemPens.ControlDark, r.Left + startOffset, r.Top + (r.Bottom - r.Top) \ 2, r.Right + endOffset, r.Top + (r.Bottom - r.Top) \ 2)
 
         End If
 

@@ -116,8 +116,7 @@ Partial Public Class PopupNotifier
 
     Public Sub Reveal()
         If InvokeRequired Then
-            Dim me_ As New MethodInvoker(AddressOf Reveal)
-            Invoke(me_)
+            Invoke(New MethodInvoker(AddressOf Reveal))
             Return
         End If
 
@@ -361,16 +360,16 @@ Partial Public Class PopupNotifier
 
         ' Draw "X"
         Dim LeftPoint As Point = CloseBox.Location
-        Dim TopPoint As Point = CloseBox.Location
-        Dim CenterPoint As Point = CloseBox.Location
+        Dim RightPoint As Point = CloseBox.Location
+        Dim BottomPoint As Point = CloseBox.Location
 
         ' The offsets (5,7), (12,7) and (8,11) form a small downward-pointing triangle inside the
         ' 17x17 box.
         LeftPoint.Offset(5, 7)
-        TopPoint.Offset(12, 7)
-        CenterPoint.Offset(8, 11)
+        RightPoint.Offset(12, 7)
+        BottomPoint.Offset(8, 11)
 
-        g.FillPolygon(SystemBrushes.ControlText, New Point() {LeftPoint, TopPoint, CenterPoint})
+        g.FillPolygon(SystemBrushes.ControlText, New Point() {LeftPoint, RightPoint, BottomPoint})
     End Sub
 
     Private Sub PaintProgressBar(ByVal g As Graphics)
@@ -403,13 +402,13 @@ Partial Public Class PopupNotifier
     End Sub
 
     Private Sub MoveDown(ByVal form As PopupNotifier)
-        Dim tspSetter As ThreadSafePropertySetter
+        Dim propertySetter As ThreadSafePropertySetter
         For Each openForm As PopupNotifier In openForms
             ' Only popups opened earlier, which sit above this one, drop by its height plus 5 to
             ' close the gap. Those below it stay where they are.
             If openForm Is form Then Exit For
-            tspSetter = New ThreadSafePropertySetter(openForm)
-            tspSetter.SetProperty(openForm, "Top", openForm.Top + form.Height + 5)
+            propertySetter = New ThreadSafePropertySetter(openForm)
+            propertySetter.SetProperty(openForm, "Top", openForm.Top + form.Height + 5)
         Next
 
         openForms.Remove(form)
@@ -418,10 +417,10 @@ Partial Public Class PopupNotifier
     End Sub
 
     Private Sub MoveUp(ByVal form As PopupNotifier)
-        Dim tspSetter As ThreadSafePropertySetter
+        Dim propertySetter As ThreadSafePropertySetter
         For Each openForm As PopupNotifier In openForms
-            tspSetter = New ThreadSafePropertySetter(openForm)
-            tspSetter.SetProperty(openForm, "Top", openForm.Top - form.Height - 5)
+            propertySetter = New ThreadSafePropertySetter(openForm)
+            propertySetter.SetProperty(openForm, "Top", openForm.Top - form.Height - 5)
         Next
         ' The form is added after the shift, so it does not move itself.
         openForms.Add(form)

@@ -36,9 +36,9 @@ Public Class SplashScreen
 
         Icon = My.Resources.App
 
-        Dim standardFont As Font = CType(ApplicationTitle.Font.Clone(), Font)
+        Dim titleFont As Font = CType(ApplicationTitle.Font.Clone(), Font)
         FontHelper.UseStandardFont(Controls)
-        ApplicationTitle.Font = standardFont
+        ApplicationTitle.Font = titleFont
 
         SysTrayIcon.Icon = My.Resources.Retrieve
         SysTrayIcon.Text = My.Application.Info.Title
@@ -147,9 +147,9 @@ Public Class SplashScreen
                         GoTo EndOfUpgradeCheck
                     End If
 
-                    Dim upgradeResponse As New ApplicationUpgradeBox(Me, String.Format(My.Resources.SoftwareUpgradeAvailable, upgradeDescription), My.Resources.SoftwareUpgradeTitle)
+                    Dim upgradeBox As New ApplicationUpgradeBox(Me, String.Format(My.Resources.SoftwareUpgradeAvailable, upgradeDescription), My.Resources.SoftwareUpgradeTitle)
 
-                    Select Case upgradeResponse.Show()
+                    Select Case upgradeBox.Show()
                         Case ApplicationUpgradeBoxResult.Download
                             Try
                                 ' Only absolute http or https addresses reach Process.Start, which
@@ -207,7 +207,7 @@ EndOfUpgradeCheck:
 
 #End Region
 
-#Region "Tooltip menu item"
+#Region "System tray menu"
 
     Private Sub ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles _
         OptionsToolStripMenuItem.Click, UpgradesToolStripMenuItem.Click, AboutToolStripMenuItem.Click, ErrorToolStripMenuItem.Click, CheckNowToolStripMenuItem.Click, ExitToolStripMenuItem.Click

@@ -85,7 +85,7 @@ Public Class Syncing
         Return task.GetAwaiter().GetResult()
     End Function
 
-    Private Sub SyncBackgroundReader_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles SyncBackgroundWorker.DoWork
+    Private Sub SyncBackgroundWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles SyncBackgroundWorker.DoWork
         ' The worker thread does not take the UI culture, so it is set here for resource strings
         ' to use the configured language.
         Threading.Thread.CurrentThread.CurrentUICulture = My.Settings.Language
@@ -110,10 +110,10 @@ Public Class Syncing
                         If Data IsNot Nothing Then
                             ' Payload layout: bytes 0–3 are the archive ID, 4–7 the time, and the
                             ' rest is the file. For example, 108 bytes leave 100 bytes of content.
-                            Dim Array As New Valnenix.System.ByteArray(Data)
-                            Dim ArchiveID As Integer = Array.ToInt32(0)
-                            Dim TimeReal As Date = Array.ToTimeReal(4)
-                            Dim Content() As Byte = Array.Subbyte(8, Array.Length - 8)
+                            Dim Payload As New Valnenix.System.ByteArray(Data)
+                            Dim ArchiveID As Integer = Payload.ToInt32(0)
+                            Dim TimeReal As Date = Payload.ToTimeReal(4)
+                            Dim Content() As Byte = Payload.Subbyte(8, Payload.Length - 8)
                             Dim File As New Valnenix.Files.TachographFile(Content)
                             Dim FileName As String = Nothing
                             Select Case File.Type

@@ -28,9 +28,9 @@ Public Class SyncingController
 
         Syncings = New System.Collections.Generic.List(Of Syncing)()
         For Each ArchiveSetting As ArchiveSetting In My.ApplicationSettings.ArchiveSettings
-            Dim Archive As New Syncing(ArchiveSetting)
-            AddHandler Archive.ErrorMessageChanged, AddressOf Syncing_ErrorMessageChanged
-            Syncings.Add(Archive)
+            Dim Sync As New Syncing(ArchiveSetting)
+            AddHandler Sync.ErrorMessageChanged, AddressOf Syncing_ErrorMessageChanged
+            Syncings.Add(Sync)
         Next
     End Sub
 
@@ -40,9 +40,9 @@ Public Class SyncingController
     ''' </summary>
     Public Shared Sub StopMonitor()
         If Not Syncings Is Nothing Then
-            For Each Archive As Syncing In Syncings
-                Archive.Cancel()
-                RemoveHandler Archive.ErrorMessageChanged, AddressOf Syncing_ErrorMessageChanged
+            For Each Sync As Syncing In Syncings
+                Sync.Cancel()
+                RemoveHandler Sync.ErrorMessageChanged, AddressOf Syncing_ErrorMessageChanged
             Next
             RemoveHandler SyncNotifyIcon.MouseClick, AddressOf SyncNotifyIcon_MouseClick
         End If

@@ -18,8 +18,8 @@ Namespace ObveRix.Collections
 
 #Region "Ctor"
 
-		Public Sub New(col As ICollection)
-			MyBase.New(col)
+		Public Sub New(collection As ICollection)
+			MyBase.New(collection)
 		End Sub
 
 		Public Sub New(capacity As Integer, growFactor As Single)

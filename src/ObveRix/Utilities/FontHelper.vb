@@ -16,12 +16,12 @@ Namespace ObveRix.Utilities
 
 #Region "Functions"
 
-		Public Sub UseStandardFont(ByVal cc As Control.ControlCollection)
+		Public Sub UseStandardFont(ByVal controls As Control.ControlCollection)
 			Dim fontFamilyStandard As FontFamily = StandardFontFamily()
 			' The template font is disposed after the loop; each control receives its own copy,
 			' keeping its bold or italic style.
 			Using standardFont As New Font(fontFamilyStandard, StandardFontSize, StandardFontUnitPoint)
-				For Each ctrl As Control In cc
+				For Each ctrl As Control In controls
 					ctrl.Font = New Font(standardFont, ctrl.Font.Style)
 					' Recurses so controls inside containers also get the font.
 					UseStandardFont(ctrl.Controls)

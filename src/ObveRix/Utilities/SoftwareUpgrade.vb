@@ -30,8 +30,8 @@ Namespace ObveRix.Utilities
 				' Resize the form by the gap between the label's height and the wrapped text's
 				' height, never less than the icon's; label 100, text 40, icon 32 shrinks it by
 				' 60.
-				Dim h = TextRenderer.MeasureText(Me.labelPrompt.Text, Me.labelPrompt.Font, Me.labelPrompt.Size, TextFormatFlags.WordBreak)
-				Me.Height = CInt(Me.Height - (Me.labelPrompt.Height - Math.Max(h.Height, Me.pictureIcon.Height)))
+				Dim textSize = TextRenderer.MeasureText(Me.labelPrompt.Text, Me.labelPrompt.Font, Me.labelPrompt.Size, TextFormatFlags.WordBreak)
+				Me.Height = CInt(Me.Height - (Me.labelPrompt.Height - Math.Max(textSize.Height, Me.pictureIcon.Height)))
 			End Set
 		End Property
 
