@@ -76,7 +76,7 @@ Public NotInheritable Class Options
             txtProxyServer.Text = ArchiveSetting.ProxyServer
             ' The stored port must lie in 1 to 65535, or the NumericUpDown throws, the error is
             ' shown and the fields after this one keep their designer values.
-            spnProxyPortNumber.Value = CDec(ArchiveSetting.ProxyPortNumber)
+            spnProxyPortNumber.Value = ArchiveSetting.ProxyPortNumber
 
             ' The options are set before the proxy domain, user and password, because the Specify
             ' handler blanks those boxes whenever it is unchecked.
@@ -225,11 +225,9 @@ Public NotInheritable Class Options
     ''' </summary>
     Private Function GetSelectedIdentificationMethod() As ProxyIdentificationMethods
 
-        ' Store the selected identification option
-        Dim identificationOption As Boolean = True
-        If identificationOption = optIdentificationDefault.Checked Then
+        If optIdentificationDefault.Checked Then
             Return ProxyIdentificationMethods.Default
-        ElseIf identificationOption = optIdentificationSpecify.Checked Then
+        ElseIf optIdentificationSpecify.Checked Then
             Return ProxyIdentificationMethods.Specific
         Else
             Return ProxyIdentificationMethods.None

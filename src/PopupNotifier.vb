@@ -34,7 +34,6 @@ Partial Public Class PopupNotifier
     Private Delegate Sub ArrangePopup(ByVal popup As PopupNotifier)
 
     Private Shared Sub ArrangePopupWorker_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles ArrangePopupWorker.DoWork
-        'logic for your backgroundworker
         Do
             ' Cancellation is checked only once per queued item.
             If ArrangePopupWorker.CancellationPending Then
@@ -390,7 +389,7 @@ Partial Public Class PopupNotifier
     Private Sub AdjustWidth(ByVal text As String, ByVal family As FontFamily)
         Using font As New Font(family, FontSize, GraphicsUnit.Point)
             ' The 50 px covers the 5 px text indent and the close box.
-            Dim width As Integer = CInt(TextRenderer.MeasureText(text, font).Width) + 50
+            Dim width As Integer = TextRenderer.MeasureText(text, font).Width + 50
 
             ' The width only ever grows. Left is reset so the right edge stays 5 px inside the
             ' working area. Text 180 px wide gives a width of 230 and Left = area width - 235.

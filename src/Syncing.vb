@@ -1,8 +1,6 @@
-Imports System.Media
 Imports Valnenix.System
 Imports Valnenix.Files
 Imports System.IO
-Imports System.Web.Services
 
 ''' <summary>
 ''' Polls one account's archive on a background worker, saves each new file, and backs off when
@@ -14,7 +12,6 @@ Public Class Syncing
     Private ArchiveSetting As ArchiveSetting
     Private _syncing As Boolean
     Private notifier As PopupNotifier = Nothing
-    Private [lock] As New Object()
     ''' <summary>
     ''' Pause is in seconds. It starts at 1 and the setter caps it at 300.
     ''' </summary>

@@ -1,6 +1,3 @@
-Imports System.Media
-Imports Valnenix.Files
-
 Public Class SyncingController
     Private Shared Syncings As System.Collections.Generic.List(Of Syncing)
     Private Shared WithEvents SyncNotifyIcon As NotifyIcon

@@ -1,6 +1,4 @@
 Imports System.Net
-Imports System.Security.Cryptography.X509Certificates
-Imports System.Net.Security
 Imports digiCentralArchiveSync.digiCentral.UpgradeService
 
 ''' <summary>
@@ -31,10 +29,10 @@ Public Class UpgradeService
         If ArchiveSetting IsNot Nothing AndAlso ArchiveSetting.UseProxy Then
             Dim Proxy As New WebProxy()
             Dim Builder As New UriBuilder()
-            Builder.Host = My.ApplicationSettings.ArchiveSettings.Item(0).ProxyServer
-            Builder.Port = My.ApplicationSettings.ArchiveSettings.Item(0).ProxyPortNumber
+            Builder.Host = ArchiveSetting.ProxyServer
+            Builder.Port = ArchiveSetting.ProxyPortNumber
             Proxy.Address = Builder.Uri
-            Select Case My.ApplicationSettings.ArchiveSettings.Item(0).IdentificationMethod
+            Select Case ArchiveSetting.IdentificationMethod
                 ' Default uses the current Windows user's credentials and Specific uses the stored
                 ' account. Any other method leaves the credentials unset.
                 Case ProxyIdentificationMethods.Default

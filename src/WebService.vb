@@ -102,8 +102,7 @@ Public Class WebService
 
                 Dim response As HttpResponseMessage = Await httpClient.GetAsync($"/data/archive/{accountId}/{lastId}")
                 If response.StatusCode = System.Net.HttpStatusCode.OK Then
-                    Dim data As Byte() = Await response.Content.ReadAsAsync(Of Byte())
-                    Return data
+                    Return Await response.Content.ReadAsAsync(Of Byte())
                 ElseIf response.StatusCode = System.Net.HttpStatusCode.NotFound Then
                     Return Nothing
                 ElseIf response.StatusCode = System.Net.HttpStatusCode.Unauthorized Then
@@ -176,8 +175,7 @@ Public Class WebService
 
                 Dim response As HttpResponseMessage = Await httpClient.GetAsync($"/data/archive/{accountId}/maxid")
                 If response.StatusCode = System.Net.HttpStatusCode.OK Then
-                    Dim data = Await response.Content.ReadAsAsync(Of Integer)()
-                    Return data
+                    Return Await response.Content.ReadAsAsync(Of Integer)()
                 ElseIf response.StatusCode = System.Net.HttpStatusCode.NotFound Then
                     Return 0
                 ElseIf response.StatusCode = System.Net.HttpStatusCode.Unauthorized Then
@@ -211,7 +209,7 @@ Public Class WebService
             Dim ws As New digiCentralArchiveSync.digiCentral.WebSite.Service
             ConnectToServer(ws)
             Dim bytesPassword() As Byte = Cryptography.Encrypt(System.Text.Encoding.Unicode.GetBytes(password), Cryptography.passPhrase, Cryptography.saltValue, Cryptography.initVector, Cryptography.keySize)
-            Return IIf(ws.TestConnection(accountId, username, Convert.ToBase64String(bytesPassword)), ConnectionType.SOAP, ConnectionType.None)
+            Return If(ws.TestConnection(accountId, username, Convert.ToBase64String(bytesPassword)), ConnectionType.SOAP, ConnectionType.None)
 
         Else
             Throw New ApplicationException($"Error: {responseGetToken.StatusCode:d} {responseGetToken.ReasonPhrase}")

@@ -31,7 +31,7 @@ Namespace ObveRix.Utilities
 			Dim path As New StringBuilder(300)
 			' Any HRESULT other than S_OK, such as an absent folder, becomes
 			' DirectoryNotFoundException.
-			If SHGetFolderPath(IntPtr.Zero, CInt(folder), IntPtr.Zero, SHGFP_TYPE_CURRENT, path) <> S_OK Then
+			If SHGetFolderPath(IntPtr.Zero, folder, IntPtr.Zero, SHGFP_TYPE_CURRENT, path) <> S_OK Then
 				Throw New System.IO.DirectoryNotFoundException()
 			End If
 			Return path.ToString

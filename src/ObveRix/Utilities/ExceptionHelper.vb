@@ -19,7 +19,7 @@ Namespace ObveRix.Utilities
 			If owner Is Nothing Then
 				Return box.Show(Nothing)
 			Else
-				Return box.Show(CType(owner, IWin32Window))
+				Return box.Show(owner)
 			End If
 		End Function
 
@@ -30,7 +30,7 @@ Namespace ObveRix.Utilities
 			If owner Is Nothing Then
 				box.Show(Nothing)
 			Else
-				box.Show(CType(owner, IWin32Window))
+				box.Show(owner)
 			End If
 		End Sub
 

@@ -31,7 +31,7 @@ Namespace ObveRix.Utilities
 				' height, never less than the icon's; label 100, text 40, icon 32 shrinks it by
 				' 60.
 				Dim textSize = TextRenderer.MeasureText(Me.labelPrompt.Text, Me.labelPrompt.Font, Me.labelPrompt.Size, TextFormatFlags.WordBreak)
-				Me.Height = CInt(Me.Height - (Me.labelPrompt.Height - Math.Max(textSize.Height, Me.pictureIcon.Height)))
+				Me.Height = Me.Height - (Me.labelPrompt.Height - Math.Max(textSize.Height, Me.pictureIcon.Height))
 			End Set
 		End Property
 
@@ -47,7 +47,7 @@ Namespace ObveRix.Utilities
 		Private Sub buttonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonCancel.Click
 			' Click runs after the button applies its own DialogResult of Cancel, so this value is
 			' what ShowDialog returns.
-			Me.DialogResult = CType(IIf(checkDoNotAsk.Checked, DialogResult.Cancel, DialogResult.Ignore), DialogResult)
+			Me.DialogResult = If(checkDoNotAsk.Checked, DialogResult.Cancel, DialogResult.Ignore)
 		End Sub
 
 		Private Sub pictureIcon_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pictureIcon.Paint
