@@ -1,54 +1,5 @@
 Imports digiCentralArchiveSync.ObveRix.Utilities
 
-Public Class NamingConvention
-	Private _index As Integer
-	Private _description As String
-
-#Region "Constructors"
-	Friend Sub New(ByVal index As Integer, ByVal description As String)
-		Me.Index = index
-		Me.Description = description
-	End Sub
-#End Region
-
-#Region "PublicProperties"
-	Public Property Index() As Integer
-		Get
-			Return Me._index
-		End Get
-		Set(ByVal value As Integer)
-			Me._index = value
-		End Set
-	End Property
-
-	Public Property Description() As String
-		Get
-			Return Me._description
-		End Get
-		Set(ByVal value As String)
-			Me._description = value
-		End Set
-	End Property
-#End Region
-
-End Class
-
-''' <summary>
-''' Each entry sits at the position equal to its Index, so a lookup by position matches Index.
-''' </summary>
-Public Class NamingConventions
-	Inherits ArrayList
-
-#Region "Constructors"
-	Friend Sub New()
-		MyBase.Add(New NamingConvention(0, My.Resources.NamingConvention0))
-		MyBase.Add(New NamingConvention(1, My.Resources.NamingConvention1))
-		MyBase.Add(New NamingConvention(2, My.Resources.NamingConvention2))
-	End Sub
-#End Region
-
-End Class
-
 Public Class Profiles
 	Private _codeUpdating As Boolean = False
 	''' <summary>
