@@ -1,6 +1,6 @@
 Imports digiCentralArchiveSync
 
-''' <summary>Jobs 2 and 3: an account's options, Apply and Test connection, through the form's handlers.</summary>
+''' <summary>An account's options, Apply and Test connection, through the form's handlers.</summary>
 <TestFixture>
 Public Class OptionsTests
 

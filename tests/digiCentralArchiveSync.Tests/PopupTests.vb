@@ -2,7 +2,7 @@ Imports System.Threading
 Imports digiCentralArchiveSync
 Imports digiCentralArchiveSync.ObveRix.Collections
 
-''' <summary>Job 5's parts: popups that stack and reveal, the queue that orders their moves, and the cross-thread setter.</summary>
+''' <summary>Popups that stack and reveal, the queue that orders their moves, and the cross-thread setter.</summary>
 <TestFixture>
 Public Class PopupTests
 

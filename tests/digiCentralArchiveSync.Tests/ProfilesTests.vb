@@ -1,7 +1,7 @@
 Imports digiCentralArchiveSync
 Imports AppSettings = digiCentralArchiveSync.My.MyApplicationSettings
 
-''' <summary>Jobs 8, 9 and 12: the accounts dialog, the About box and the saved settings.</summary>
+''' <summary>The accounts dialog, the About box and the saved settings.</summary>
 <TestFixture>
 Public Class ProfilesTests
 

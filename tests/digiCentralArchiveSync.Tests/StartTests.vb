@@ -1,6 +1,6 @@
 Imports digiCentralArchiveSync
 
-''' <summary>Job 1 (start) and job 11 (exit), through the program's own Sub Main.</summary>
+''' <summary>Start and exit, through the program's own Sub Main.</summary>
 <TestFixture>
 Public Class StartTests
 

@@ -1,7 +1,7 @@
 Imports digiCentralArchiveSync
 Imports AppSettings = digiCentralArchiveSync.My.MyApplicationSettings
 
-''' <summary>Jobs 4 to 7: the sync of each account, its popup, its error and Check now.</summary>
+''' <summary>The sync of each account, its popup, its error and Check now.</summary>
 <TestFixture>
 Public Class SyncingTests
 

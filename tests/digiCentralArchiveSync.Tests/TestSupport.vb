@@ -155,7 +155,7 @@ Friend Module TestSupport
 
     ''' <summary>
     ''' Runs the program's own Sub Main. A program still running after two minutes is ended, so
-    ''' that a broken job fails its test instead of hanging the run.
+    ''' that a program that never ends fails its test instead of hanging the run.
     ''' </summary>
     Public Sub RunProgram()
         Dim watchdog As New Windows.Forms.Timer With {.Interval = 120000}

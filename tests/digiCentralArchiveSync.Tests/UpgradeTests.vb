@@ -2,7 +2,7 @@ Imports digiCentralArchiveSync
 Imports digiCentralArchiveSync.ObveRix.Utilities
 Imports AppSettings = digiCentralArchiveSync.My.MyApplicationSettings
 
-''' <summary>Job 10: the upgrade check, automatic and from the Upgrades item, and the upgrade box's answers.</summary>
+''' <summary>The upgrade check, automatic and from the Upgrades item, and the upgrade box's answers.</summary>
 <TestFixture>
 Public Class UpgradeTests
 

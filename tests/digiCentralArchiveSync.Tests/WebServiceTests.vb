@@ -1,6 +1,6 @@
 Imports digiCentralArchiveSync
 
-''' <summary>Job 3's connection test and the REST-then-SOAP choice that every web call rests on.</summary>
+''' <summary>The connection test and the REST-then-SOAP choice that every web call rests on.</summary>
 <TestFixture>
 Public Class WebServiceTests
 
