@@ -133,9 +133,9 @@ Partial Public Class PopupNotifier
 
     Public Overloads Sub Hide()
         MouseOver = False
-        ' Passing -1 for both values stops the timer. Like Reveal, Hide needs Show to have run
+        ' Passing Infinite for both values stops the timer. Like Reveal, Hide needs Show to have run
         ' first.
-        fadeTimer.Change(-1, -1)
+        fadeTimer.Change(Timeout.Infinite, Timeout.Infinite)
         Opacity = 1.0
         animator.Method = FormAnimator.AnimationMethod.Slide
         animator.Direction = FormAnimator.AnimationDirection.Down
@@ -145,7 +145,7 @@ Partial Public Class PopupNotifier
 
     Public Overloads Sub Close()
         If fadeTimer IsNot Nothing Then
-            fadeTimer.Change(-1, -1)
+            fadeTimer.Change(Timeout.Infinite, Timeout.Infinite)
         End If
 
         Application.DoEvents()
